@@ -466,7 +466,7 @@ Public Class Form_FileZipper
             Dim 拡張子 As String = System.IO.Path.GetExtension(ファイルパス)
 
             If 拡張子.ToLower = ".zip" Then
-                Dim CF_解凍した先のフォルダパス As String = System.IO.Path.GetDirectoryName(ファイルパス)
+                Dim CF_解凍した先のフォルダパス As String = System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(ファイルパス))
 
                 If SevenZip.deCompress7Z(ファイルパス, CF_解凍した先のフォルダパス, パスワード) Then
                     Return True
