@@ -91,8 +91,18 @@ static int error_code(int status, const char *text)
     }
 }
 
+/* Reads a Windows path as Windows does, with backslashes as folder separators; changes it in place. */
+static char *slashes(char *path)
+{
+    for (char *c = path; *c != '\0'; c++)
+        if (*c == '\\')
+            *c = '/';
+    return path;
+}
+
 /* Runs a command line of 7-zip32.dll's: split as Windows splits a program's arguments (white space
- * separates; double quotes group and are removed), without the DLL's own -hide switch. */
+ * separates; double quotes group and are removed), without the DLL's own -hide switch. Paths (the
+ * words that are not switches, and the value of -o) are read with slashes(); passwords are not. */
 int SevenZip(void *hwnd, const char *cmdline, char *output, int size)
 {
     size_t n = strlen(cmdline);
@@ -117,9 +127,12 @@ int SevenZip(void *hwnd, const char *cmdline, char *output, int size)
             *w++ = *cmdline;
     }
     *w = '\0';
-    for (int i = n = 1; i < argc; i++)
+    for (int i = n = 1; i < argc; i++) {
+        if (argv[i][0] != '-' || strncmp(argv[i], "-o", 2) == 0)
+            slashes(argv[i]);
         if (strcmp(argv[i], "-hide") != 0)
             argv[n++] = argv[i];
+    }
     argv[n] = NULL;
     status = run7z(argv, &text);
     if (output != NULL && size > 0)
@@ -138,7 +151,7 @@ int SevenZipGetRunning(void)
 
 void *SevenZipOpenArchive(void *hwnd, const char *file, int mode)
 {
-    char *argv[] = {"7z", "l", "-slt", (char *)file, NULL}, *text, *entries;
+    char *path = slashes(strdup(file)), *argv[] = {"7z", "l", "-slt", path, NULL}, *text, *entries;
     ARCHIVE *archive;
 
     (void)hwnd;
@@ -148,13 +161,15 @@ void *SevenZipOpenArchive(void *hwnd, const char *file, int mode)
             continue;
         if (run7z(argv, &text) != 0 || (entries = strstr(text, "\n----------\n")) == NULL) {
             free(text);
-            return NULL;
+            break;
         }
         archive = archives[i] = calloc(1, sizeof *archive);
         archive->listing = text;
         archive->next = entries;
+        free(path);
         return (void *)(long)(i + 1);
     }
+    free(path);
     return NULL;
 }
 

@@ -52,6 +52,20 @@ Public Class Test_SevenZip
     End Sub
 
     <Fact>
+    Public Sub 共有フォルダのパスで圧縮して解凍できる()
+        Dim CF_フォルダ As String = 作業フォルダ()
+        ファイル作成(CF_フォルダ, "a.txt", "on a share")
+        Dim CF_共有 As String = "\" & CF_フォルダ.Replace("/"c, "\"c)
+
+        Assert.True(SevenZip.Compress7Z(Nothing, CF_共有 & "\a.zip", CF_共有 & "\a.txt", "", "pw", True))
+        File.Delete(Path.Combine(CF_フォルダ, "a.txt"))
+        Assert.True(SevenZip.deCompress7Z(Nothing, CF_共有 & "\a.zip", CF_共有, "pw", True))
+
+        Assert.Equal({"a.txt", "a.zip"}, ファイル一覧(CF_フォルダ))
+        Assert.Equal("on a share", File.ReadAllText(Path.Combine(CF_フォルダ, "a.txt")))
+    End Sub
+
+    <Fact>
     Public Sub 届かない共有フォルダのパスはFalseを返す()
         Dim CF_フォルダ As String = 作業フォルダ()
 
