@@ -371,8 +371,10 @@ catch_処理:
             objプロセス.BeginOutputReadLine()
 
 
-            ' Close frees this Process object only; the started command keeps running.
-            objプロセス.Close()
+            ' Close frees this Process object and its output pipe once the command has ended, so
+            ' the command can write its output to the end.
+            objプロセス.EnableRaisingEvents = True
+            AddHandler objプロセス.Exited, Sub() objプロセス.Close()
             'キーが押されるまで待機する
             Console.ReadLine()
 

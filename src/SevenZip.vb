@@ -426,6 +426,7 @@ Public Class SevenZip
             If Not NoMsg Then
                 i = MsgBox(strMsg, vbExclamation, "エラー")
             End If
+            Dispose()
             Return False
         End If
         handle = OpenArchive.Invoke(CType(hwnd, IntPtr), zipFile, 0)
@@ -457,16 +458,16 @@ Public Class SevenZip
         ret = CloseArchive.Invoke(handle)
         Dim sLogData As New System.Text.StringBuilder(500)
         Dim sb As String
-        ' Example: zipFile C:\a.zip, toDir C:\out and strPWD pw give ` x  -y -ppw "C:\a.zip"
+        ' Example: zipFile C:\a.zip, toDir C:\out and strPWD pw give ` x  -y -p"pw" "C:\a.zip"
         ' -o"C:\out"`. Comparing with Nothing also treats an empty string as no password. The
-        ' password goes in unquoted, so it must not contain spaces or double quotes. -y answers
+        ' password goes in quoted, so it may hold spaces but not double quotes. -y answers
         ' every prompt with yes, so existing files are overwritten.
         If Not NoMsg Then
             sb = " x  -y " &
-                        CStr(IIf(strPWD = Nothing, "", "-p" & strPWD & " ")) & """" &
+                        CStr(IIf(strPWD = Nothing, "", "-p""" & strPWD & """ ")) & """" &
                         zipFile & """" & " -o" & """" & toDir & """"
         Else
-            sb = " x  -hide -bd -y " + CStr(IIf(strPWD = Nothing, "", "-p" & strPWD & " ")) & """" +
+            sb = " x  -hide -bd -y " + CStr(IIf(strPWD = Nothing, "", "-p""" & strPWD & """ ")) & """" +
             zipFile & """" + " -o" + """" + toDir + """"
         End If
 
@@ -628,13 +629,14 @@ Public Class SevenZip
             If Not NoMsg Then
                 i = MsgBox(strMsg, vbExclamation, "エラー " + My.Application.Info.AssemblyName)
             End If
+            Dispose()
             Return False
         End If
 
         '圧縮実行
         Dim pwd1 As String = " "
         If Not (zipPWD = "") Then
-            pwd1 = " -p" + zipPWD + " "
+            pwd1 = " -p""" + zipPWD + """ "
         End If
         Dim s圧縮方法説明 As String = ""
 
@@ -642,9 +644,7 @@ Public Class SevenZip
         Dim s圧縮対象ファイル As String = """" + srcPath + """"
         Dim s引数 As String = "a "
 
-        ' SevinZipType and ArcHide are only read when NoMsg is False. With NoMsg True the archive
-        ' is always zip at -mx1 with -hide.
-        If Not NoMsg Then
+        ' SevinZipType and ArcHide are read whatever NoMsg is; NoMsg only stops the message boxes.
             If ArcHide = True Then
                 s引数 &= " -hide "
             End If
@@ -671,9 +671,6 @@ Public Class SevenZip
                     s引数 &= " -tzip -ssw -mx1 -mmt=on " & s7zipFile & pwd1 & s圧縮対象ファイル
 
             End Select
-        Else
-            s引数 &= " -tzip -mx1 " & "-hide " & s7zipFile & pwd1 & s圧縮対象ファイル
-        End If
 
         Dim sLogData As New System.Text.StringBuilder(500)
         i = DoSevenZip.Invoke(Nothing, s引数, sLogData, sLogData.Capacity)

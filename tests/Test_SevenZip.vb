@@ -10,14 +10,17 @@ Public Class Test_SevenZip
     Public Sub Compress7Zは種類ごとの形式でパスワード付きの書庫を作る(ByVal 種類 As SevenZip.SevinZipType, ByVal 形式 As String, ByVal 方式 As String)
         Dim CF_フォルダ As String = 作業フォルダ()
         Dim CF_ファイル As String = ファイル作成(CF_フォルダ, "a.txt", New String("a"c, 1000))
-        Dim CF_書庫 As String = Path.Combine(CF_フォルダ, "a.arc")
 
-        Assert.True(SevenZip.Compress7Z(CF_書庫, CF_ファイル, "", "pw", False, True, 種類))
+        For Each CF_メッセージなし As Boolean In {False, True}
+            Dim CF_書庫 As String = Path.Combine(CF_フォルダ, CF_メッセージなし & ".arc")
 
-        Dim CF_一覧 As String = 七z("l", "-slt", "-ppw", CF_書庫).Item2
-        Assert.Contains(形式, CF_一覧)
-        Assert.Contains(方式, CF_一覧)
-        Assert.Equal(New String("a"c, 1000), 七z("x", "-ppw", "-so", CF_書庫).Item2)
+            Assert.True(SevenZip.Compress7Z(CF_書庫, CF_ファイル, "", "pw", CF_メッセージなし, True, 種類))
+
+            Dim CF_一覧 As String = 七z("l", "-slt", "-ppw", CF_書庫).Item2
+            Assert.Contains(形式, CF_一覧)
+            Assert.Contains(方式, CF_一覧)
+            Assert.Equal(New String("a"c, 1000), 七z("x", "-ppw", "-so", CF_書庫).Item2)
+        Next
     End Sub
 
     <Fact>

@@ -24,9 +24,9 @@ Public Class Test_起動とコマンドライン
         Dim CF_フォルダ As String = 作業フォルダ()
         Dim CF_ファイル As String = ファイル作成(CF_フォルダ, "x.txt", "hello")
 
-        Assert.Equal(0, FileZipper実行("1", CF_ファイル, "p<w!*?[^~"))
+        Assert.Equal(0, FileZipper実行("1", CF_ファイル, "p<w !*?[^~"))
 
-        Dim CF_結果 = 七z("x", "-pp<w!*?[^~", "-so", CF_ファイル & ".zip")
+        Dim CF_結果 = 七z("x", "-pp<w !*?[^~", "-so", CF_ファイル & ".zip")
         Assert.Equal(0, CF_結果.Item1)
         Assert.Equal("hello", CF_結果.Item2)
         Assert.NotEqual(0, 七z("t", "-pother", CF_ファイル & ".zip").Item1)
@@ -50,11 +50,11 @@ Public Class Test_起動とコマンドライン
         Dim CF_フォルダ As String = 作業フォルダ()
         ファイル作成(CF_フォルダ, "src/y.txt", "world")
         Dim CF_zip As String = Path.Combine(CF_フォルダ, "y.zip")
-        Assert.Equal(0, 七z("a", "-tzip", "-ppw", CF_zip, Path.Combine(CF_フォルダ, "src", "y.txt")).Item1)
+        Assert.Equal(0, 七z("a", "-tzip", "-pp w", CF_zip, Path.Combine(CF_フォルダ, "src", "y.txt")).Item1)
 
         Environment.CurrentDirectory = CF_フォルダ
 
-        Assert.Equal(0, FileZipper実行("2", "y.zip", "pw"))
+        Assert.Equal(0, FileZipper実行("2", "y.zip", "p w"))
 
         Assert.Equal("world", File.ReadAllText(Path.Combine(CF_フォルダ, "y.txt")))
     End Sub
