@@ -645,32 +645,32 @@ Public Class SevenZip
         Dim s引数 As String = "a "
 
         ' SevinZipType and ArcHide are read whatever NoMsg is; NoMsg only stops the message boxes.
-            If ArcHide = True Then
-                s引数 &= " -hide "
-            End If
-            Select Case SevinZipType
-                Case SevinZipType.高圧縮率7z  '(2)LZMA法による高圧縮率、遅い 7-ZIP圧縮率描大
-                    s圧縮方法説明 = "( 7z 高圧縮率)"
-                    ' -ssw also compresses files opened for writing by other programs, and -mmt=4
-                    ' uses up to four threads. d=23 sets a 2^23-byte (8 MiB) dictionary.
-                    s引数 &= " -t7z -ssw -mx7 -mmt=4 -m0=LZMA2:d=23:a=1 " & s7zipFile & pwd1 & s圧縮対象ファイル
+        If ArcHide = True Then
+            s引数 &= " -hide "
+        End If
+        Select Case SevinZipType
+            Case SevinZipType.高圧縮率7z  '(2)LZMA法による高圧縮率、遅い 7-ZIP圧縮率描大
+                s圧縮方法説明 = "( 7z 高圧縮率)"
+                ' -ssw also compresses files opened for writing by other programs, and -mmt=4
+                ' uses up to four threads. d=23 sets a 2^23-byte (8 MiB) dictionary.
+                s引数 &= " -t7z -ssw -mx7 -mmt=4 -m0=LZMA2:d=23:a=1 " & s7zipFile & pwd1 & s圧縮対象ファイル
 
-                Case SevinZipType.高速7z '(1)-- LZMA法による高速圧縮 　7-ZIP圧縮率描大
-                    s圧縮方法説明 = "( 7z 高速)"
-                    ' Level 1 with the fast LZMA mode and the hc4 match finder favours speed over
-                    ' ratio.
-                    s引数 &= " -t7z -ssw -mx1 -mmt=on -m0=LZMA:a=0:mf=hc4 " & s7zipFile & pwd1 & s圧縮対象ファイル
+            Case SevinZipType.高速7z '(1)-- LZMA法による高速圧縮 　7-ZIP圧縮率描大
+                s圧縮方法説明 = "( 7z 高速)"
+                ' Level 1 with the fast LZMA mode and the hc4 match finder favours speed over
+                ' ratio.
+                s引数 &= " -t7z -ssw -mx1 -mmt=on -m0=LZMA:a=0:mf=hc4 " & s7zipFile & pwd1 & s圧縮対象ファイル
 
-                Case SevinZipType.無圧縮
-                    s圧縮方法説明 = "( Zip 無圧縮)"
-                    ' -mx0 stores entries without compression.
-                    s引数 &= " -tzip -mx0 " & s7zipFile & pwd1 & s圧縮対象ファイル
+            Case SevinZipType.無圧縮
+                s圧縮方法説明 = "( Zip 無圧縮)"
+                ' -mx0 stores entries without compression.
+                s引数 &= " -tzip -mx0 " & s7zipFile & pwd1 & s圧縮対象ファイル
 
-                Case Else
-                    s圧縮方法説明 = "( Zip )"
-                    s引数 &= " -tzip -ssw -mx1 -mmt=on " & s7zipFile & pwd1 & s圧縮対象ファイル
+            Case Else
+                s圧縮方法説明 = "( Zip )"
+                s引数 &= " -tzip -ssw -mx1 -mmt=on " & s7zipFile & pwd1 & s圧縮対象ファイル
 
-            End Select
+        End Select
 
         Dim sLogData As New System.Text.StringBuilder(500)
         i = DoSevenZip.Invoke(Nothing, s引数, sLogData, sLogData.Capacity)
