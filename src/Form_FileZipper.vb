@@ -66,8 +66,8 @@ Public Class Form_FileZipper
             End If
 
             'パスワードキー読み込み
-            Dim CF_このEXEがある场所 = System.Reflection.Assembly.GetExecutingAssembly().Location '自分がいる场所
-            Dim CF_このEXEがあるフォルダ = System.IO.Path.GetDirectoryName(CF_このEXEがある场所) ' このexeの入っているフォルダを取得
+            Dim CF_このEXEがある場所 = System.Reflection.Assembly.GetExecutingAssembly().Location '自分がいる場所
+            Dim CF_このEXEがあるフォルダ = System.IO.Path.GetDirectoryName(CF_このEXEがある場所) ' このexeの入っているフォルダを取得
             Dim CF_パスワードキーファイルの場所 As String = CF_このEXEがあるフォルダ & "\key.txt" 'キーファイルの場所を指定
             Dim CF_キーとして読み込んだもの As String = Me.Class_FileReadWrite.ファイル読み込み(CF_パスワードキーファイルの場所)
 
