@@ -43,18 +43,18 @@ Public Class Form_FileZipper
                 End If
             Next
 
-            If コマンドライン引数(0) <> "" Then
+            If コマンドライン引数(ENUM_コマンドライン引数.処理種類) <> "" Then
 
-                Select Case コマンドライン引数(0)
+                Select Case コマンドライン引数(ENUM_コマンドライン引数.処理種類)
 
-                    Case CType(ENUM_処理種類.圧縮, String) : CF_ファイルパス = コマンドライン引数(CType(ENUM_コマンドライン引数.対象パス, Integer))
+                    Case CType(ENUM_処理種類.圧縮, String) : CF_ファイルパス = コマンドライン引数(ENUM_コマンドライン引数.対象パス)
                         CF_変換後のファイルパス = CF_ファイルパス & ".zip"
-                        CF_パスワード = コマンドライン引数(CType(ENUM_コマンドライン引数.パスワード, Integer))
+                        CF_パスワード = コマンドライン引数(ENUM_コマンドライン引数.パスワード)
 
                         CompressionInZip(CF_変換後のファイルパス, CF_ファイルパス, CF_パスワード)
 
-                    Case CType(ENUM_処理種類.解凍, String) : CF_ファイルパス = コマンドライン引数(CType(ENUM_コマンドライン引数.対象パス, Integer))
-                        CF_パスワード = コマンドライン引数(CType(ENUM_コマンドライン引数.パスワード, Integer))
+                    Case CType(ENUM_処理種類.解凍, String) : CF_ファイルパス = コマンドライン引数(ENUM_コマンドライン引数.対象パス)
+                        CF_パスワード = コマンドライン引数(ENUM_コマンドライン引数.パスワード)
                         DeCompressionFromZip(CF_ファイルパス, CF_パスワード)
 
                     Case Else
