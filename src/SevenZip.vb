@@ -457,31 +457,31 @@ Public Class SevenZip
 
         ret = CloseArchive.Invoke(handle)
         Dim sLogData As New System.Text.StringBuilder(500)
-        Dim sb As String
+        Dim s引数 As String
         ' Example: zipFile C:\a.zip, toDir C:\out and strPWD pw give ` x  -y -p"pw" "C:\a.zip"
         ' -o"C:\out"`. Comparing with Nothing also treats an empty string as no password. The
         ' password goes in quoted, so it may hold spaces but not double quotes. -y answers
         ' every prompt with yes, so existing files are overwritten.
         If Not NoMsg Then
-            sb = " x  -y " &
+            s引数 = " x  -y " &
                         CStr(IIf(strPWD = Nothing, "", "-p""" & strPWD & """ ")) & """" &
                         zipFile & """" & " -o" & """" & toDir & """"
         Else
-            sb = " x  -hide -bd -y " + CStr(IIf(strPWD = Nothing, "", "-p""" & strPWD & """ ")) & """" +
+            s引数 = " x  -hide -bd -y " + CStr(IIf(strPWD = Nothing, "", "-p""" & strPWD & """ ")) & """" +
             zipFile & """" + " -o" + """" + toDir + """"
         End If
 
 
         ' dwSize is taken from the builder's own capacity, so the two stay in step if the 500
         ' changes.
-        ret = DoSevenZip.Invoke(Nothing, sb, sLogData, sLogData.Capacity)
+        ret = DoSevenZip.Invoke(Nothing, s引数, sLogData, sLogData.Capacity)
         If ret = 0 Then
             deCompress7Z_Main = True
         Else
             ' The message repeats the full command line, password switch included.
             strMsg = "7-zip32.dll でエラーがありました...　　" + vbCrLf +
                     ret.ToString + vbCrLf + nvc7zipEr.Item(ret.ToString) + vbCrLf + vbCrLf +
-                    sb + vbCrLf + "zip7.DoSevenZip"
+                    s引数 + vbCrLf + "zip7.DoSevenZip"
             If Not NoMsg Then
                 i = MsgBox(strMsg, vbExclamation, "エラー")
             End If
