@@ -316,13 +316,12 @@ Public Class SevenZip
                               ByRef strErr As String, _
                               Optional ByVal isCancel As Boolean = False) As Integer
         'UNCを使えるようにする
-        Dim er As Integer
         fWNetCon = WNetAddConnection(lpRemoteName, lpPassword, lpLocalName)
 
         strErr = nvcWNetConEr.Item(CStr(fWNetCon))
 
         If fWNetCon = 0 And lpLocalName <> String.Empty And isCancel = True Then
-            er = WNetCancelConnection(lpLocalName, False)   'UNC 切断
+            WNetCancelConnection(lpLocalName, False)   'UNC 切断
         End If
 
     End Function
@@ -429,7 +428,7 @@ Public Class SevenZip
             Dispose()
             Return False
         End If
-        handle = OpenArchive.Invoke(CType(hwnd, IntPtr), zipFile, 0)
+        handle = OpenArchive.Invoke(hwnd, zipFile, 0)
 
         ' FindFirst and FindNext return 0 while an entry was found. The same target is overwritten
         ' by each call, so its name is copied into the array first.
@@ -598,17 +597,6 @@ Public Class SevenZip
 
         End If
 
-        If i = MB_OK Then
-            Dim dirPath As String = IO.Path.GetDirectoryName(srcPath)
-            If dirPath = "" Then
-                dirPath = srcPath
-            End If
-            Dim dirPart As String = IO.Path.GetFileName(srcPath)
-
-
-
-        End If
-
         ' load the dll
         If Load() = False Then
 
@@ -619,8 +607,6 @@ Public Class SevenZip
             Return False
 
         End If
-
-        Dim target As INDIVIDUALINFO = New INDIVIDUALINFO
 
         If GetRunning.Invoke = True Then
             ' is something lke a "7-zip32.dll is already in use...
@@ -638,7 +624,6 @@ Public Class SevenZip
         If Not (zipPWD = "") Then
             pwd1 = " -p""" + zipPWD + """ "
         End If
-        Dim s圧縮方法説明 As String = ""
 
         Dim s7zipFile As String = """" + zipFile + """ "
         Dim s圧縮対象ファイル As String = """" + srcPath + """"
@@ -650,24 +635,20 @@ Public Class SevenZip
         End If
         Select Case SevinZipType
             Case SevinZipType.高圧縮率7z  '(2)LZMA法による高圧縮率、遅い 7-ZIP圧縮率描大
-                s圧縮方法説明 = "( 7z 高圧縮率)"
                 ' -ssw also compresses files opened for writing by other programs, and -mmt=4
                 ' uses up to four threads. d=23 sets a 2^23-byte (8 MiB) dictionary.
                 s引数 &= " -t7z -ssw -mx7 -mmt=4 -m0=LZMA2:d=23:a=1 " & s7zipFile & pwd1 & s圧縮対象ファイル
 
             Case SevinZipType.高速7z '(1)-- LZMA法による高速圧縮 　7-ZIP圧縮率描大
-                s圧縮方法説明 = "( 7z 高速)"
                 ' Level 1 with the fast LZMA mode and the hc4 match finder favours speed over
                 ' ratio.
                 s引数 &= " -t7z -ssw -mx1 -mmt=on -m0=LZMA:a=0:mf=hc4 " & s7zipFile & pwd1 & s圧縮対象ファイル
 
             Case SevinZipType.無圧縮
-                s圧縮方法説明 = "( Zip 無圧縮)"
                 ' -mx0 stores entries without compression.
                 s引数 &= " -tzip -mx0 " & s7zipFile & pwd1 & s圧縮対象ファイル
 
             Case Else
-                s圧縮方法説明 = "( Zip )"
                 s引数 &= " -tzip -ssw -mx1 -mmt=on " & s7zipFile & pwd1 & s圧縮対象ファイル
 
         End Select
