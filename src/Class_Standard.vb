@@ -4,8 +4,6 @@ Public Class Class_Standard
 
 #Region "共通変数"
 
-#Region "共通変数"
-
     Public ConfigFileName_拡張子付_実行タスク一覧 As String = "ExecTaskList.xml"
 
     Public ConfigFileName_拡張子付_タスクDB As String = "TaskDB.xml"
@@ -19,8 +17,6 @@ Public Class Class_Standard
     Public PG名 As String = "FileZipper"
 
     Public 改行 As String = Environment.NewLine
-
-#End Region
 
 #End Region
 
