@@ -575,7 +575,6 @@ Public Class SevenZip
         Dim strMsg As String = ""
 
 
-        i = MB_OK
         If srcPath.IndexOf("\\") >= 0 Then  'UNCの場合
 
             ' Both branches pass the same text, except that a Nothing FolderUNCPW compares equal
@@ -629,7 +628,6 @@ Public Class SevenZip
         Dim s圧縮対象ファイル As String = """" + srcPath + """"
         Dim s引数 As String = "a "
 
-        ' SevinZipType and ArcHide are read whatever NoMsg is; NoMsg only stops the message boxes.
         If ArcHide = True Then
             s引数 &= " -hide "
         End If
